@@ -17,8 +17,9 @@ Public Class Frm_pri
                 Exit Sub
             End If
             base_datver()
-            ' carga_db has already shown why the database could not be opened.
-            If carga_hst_db("telegram_hst") = False Then Exit Sub
+            ' carga_hst_db gives False with no message when base_ver could not be opened (a wrong
+            ' password, say), so carga_db is asked again to show why.
+            If carga_hst_db("telegram_hst") = False AndAlso carga_db(dbs1, "telegram_hst") = False Then Exit Sub
             If Existe(dbs1, "whats_msj_hst") = False Then
                 dbs1.Execute("create table whats_msj_hst (id int auto_increment primary key, fecha date, hora time, mensaje text)")
             End If
