@@ -24,13 +24,18 @@ Public Class TelegramTests
         Return servidor
     End Function
 
-    Private Shared Function Filas(mensaje As String) As Integer
+    ''' <summary>A command on the program's history connection, with its one value bound.</summary>
+    Private Shared Function Consulta(sql As String, valor As String) As Command
         Dim cmd As New Command
         cmd.ActiveConnection = dbs1
-        cmd.CommandText = "select count(*) as n from whats_msj_hst where mensaje = ?"
-        cmd.Parameters.Append(cmd.CreateParameter("mensaje", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, 255, mensaje))
+        cmd.CommandText = sql
+        cmd.Parameters.Append(cmd.CreateParameter("valor", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, 255, valor))
+        Return cmd
+    End Function
+
+    Private Shared Function Filas(mensaje As String) As Integer
         Dim rs As New Recordset
-        rs.Open(cmd)
+        rs.Open(Consulta("select count(*) as n from whats_msj_hst where mensaje = ?", mensaje))
         Return rs.Fields("n").Value
     End Function
 
@@ -89,11 +94,7 @@ Public Class TelegramTests
         Dim frm As New Frm_telegram
         frm.Show()
         Dim fila = frm.ListView1.Items.Cast(Of ListViewItem).Single(Function(f) f.SubItems(2).Text = "para el historial")
-        Dim cmd As New Command
-        cmd.ActiveConnection = dbs1
-        cmd.CommandText = "delete from whats_msj_hst where id = ?"
-        cmd.Parameters.Append(cmd.CreateParameter("id", DataTypeEnum.adVarChar, ParameterDirectionEnum.adParamInput, 10, fila.SubItems(3).Text))
-        cmd.Execute()
+        Consulta("delete from whats_msj_hst where id = ?", fila.SubItems(3).Text).Execute()
         Dim limite = Now.AddSeconds(8)
         Do While fila.ListView IsNot Nothing AndAlso Now < limite
             Application.DoEvents()
