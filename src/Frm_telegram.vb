@@ -63,7 +63,7 @@ Public Class Frm_telegram
                 ' Runs one query per shown row and removes the row when no record with that id
                 ' comes back.
                 For l As Integer = 0 To ListView1.Items.Count - 1
-                    If ListView1.Items.Count = l - 1 Then Exit For
+                    If ListView1.Items.Count = l Then Exit For
                     rst_telegram_hst = New ADODB.Recordset
                     rst_telegram_hst.Open("select * from whats_msj_hst where id = '" & CLng(Val(ListView1.Items.Item(l).SubItems.Item(3).Text)) & "' order by id desc limit 100", dbs1, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockReadOnly)
                     If rst_telegram_hst.EOF = True Then
