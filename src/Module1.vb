@@ -29,11 +29,10 @@ Module Module1
                             "PWD=" & server_rst.Fields("campo_psw").Value)
             Return True
         Catch ex As Exception
-            Dim msg As String = ex.Message
             ' Failure is reported by message box and the False return, not by an exception.
             carga_db = False
 
-            MsgBox(msg)
+            MsgBox(ex.Message)
             Err.Clear()
         End Try
     End Function
