@@ -44,7 +44,7 @@ Module Module1
     Public Function Existe(ByVal dbs_his_dat As Connection, ByVal La_Tabla As String) As Boolean
 
         Try
-            Dim re As New Recordset
+            Dim re As Recordset
             Dim Tablas As String()
             re = dbs_his_dat.OpenSchema(SchemaEnum.adSchemaTables)
             If re.EOF = False Then
