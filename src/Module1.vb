@@ -19,12 +19,12 @@ Module Module1
     ''' recordset must be open and positioned. The connection object is shared by reference, so the
     ''' caller's object is the one opened.
     ''' </summary>
-    Public Function carga_db(ByVal conecction As Connection, ByVal db_file As String) As Boolean
+    Public Function carga_db(ByVal connection As Connection, ByVal db_name As String) As Boolean
         Try
-            conecction.Open("Driver={mysql odbc 8.0 unicode driver}; " & _
+            connection.Open("Driver={mysql odbc 8.0 unicode driver}; " & _
                             "Server=" & server_rst.Fields("campo_srv").Value & "; " & _
                             "PORT=" & server_rst.Fields("campo_port").Value & "; " & _
-                            "Database=" & db_file & "; " & _
+                            "Database=" & db_name & "; " & _
                             "UID=" & server_rst.Fields("campo_usr").Value & "; " & _
                             "PWD=" & server_rst.Fields("campo_psw").Value)
             Return True
